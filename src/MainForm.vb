@@ -38,6 +38,8 @@ Public Class MainForm
     Public Software_Product_Code As String
     Public Software_Name As String
     Public Is_Licensed As Boolean
+    ''' <summary>The form whose Init is running, whose CheckLic the product's licence module runs.</summary>
+    Friend Shared Checking As MainForm
 
     ''' <summary>
     ''' This is evaluated at construction, while Software_Name and Software_Version_Code are still
@@ -156,7 +158,7 @@ Public Class MainForm
     ''' returns True. If neither holds, startup runs again so a newly installed licence can be seen,
     ''' and LicenseInstalled decides the result.
     ''' </summary>
-    Private Function CheckLic() As Boolean
+    Friend Function CheckLic() As Boolean
         ' First run?
         Dim Temp As Boolean
         If FirstRun Then
@@ -199,6 +201,7 @@ Public Class MainForm
     Public Sub Init(ByVal aStartup As Integer, ByVal softwareName As String, ByVal softwareProductCode As String, ByVal softwareVersionCode As String, ByVal evalKey As String)
         NETWORKNAME = "standalone"
         rh = 0
+        Checking = Me
         Try
             If softwareName.Contains("ARD") Then
                 Is_Licensed = OldARDPatch.ARDLIC.Module1.CheckLic()

@@ -207,7 +207,7 @@ Namespace My
                                 Return False
                             End If
 
-                            Dim provider As System.Globalization.IFormatProvider = System.Globalization.CultureInfo.InvariantCulture()
+                            Dim provider As System.IFormatProvider = System.Globalization.CultureInfo.InvariantCulture()
                             Dim format As String = "dd-MM-yyyy"
                             ' Parsed with the invariant culture so the fixed pattern works
                             ' whatever the regional settings; the result is midnight at the start

@@ -53,6 +53,15 @@ Namespace My
                 Return CType(Me("ZenteZa_org_dyndns_mitano_Service1"),String)
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("iexplore.exe")>  _
+        Public ReadOnly Property BROWSER_EXE() As String
+            Get
+                Return CType(Me("BROWSER_EXE"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
