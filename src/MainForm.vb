@@ -101,8 +101,8 @@ Public Class MainForm
 
 
     Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-
-
+        License_Check_Result()
+        CheckVersion(Software_Name, Software_Version_Code)
     End Sub
 
     ''' <summary>
@@ -113,7 +113,14 @@ Public Class MainForm
     End Sub
 
     Private Sub Button_Evaluate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Evaluate.Click
-
+        Dim EvaluateForm As New EvaluateForm
+        EvaluateForm.Software_Name = Software_Name
+        EvaluateForm.Software_Version_Code = Software_Version_Code
+        EvaluateForm.Software_Product_Code = Software_Product_Code
+        EvaluateForm.LIC_FILE_LOCATION = LIC_FILE_LOCATION
+        EvaluateForm.ShowDialog()
+        If EvalDataCollected Then Is_Licensed = CheckLic()
+        License_Check_Result()
     End Sub
 
     Private Sub Button_Activate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Activate.Click
@@ -149,7 +156,7 @@ Public Class MainForm
     End Sub
 
     Public Function CheckLicenceIsObtained(ByVal licHandle As IntPtr) As Boolean
-
+        Return CheckLic()
     End Function
 
     ''' <summary>
@@ -247,8 +254,14 @@ Public Class MainForm
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Renews a floating licence as the renew timer does; netConnected tells whether a leased licence
+    ''' is still held from the server.
+    ''' </summary>
     Public Function CheckHeartBeat(ByVal licHangle As System.IntPtr, ByRef netConnected As Boolean) As Boolean
-
+        My.Application._floatingLicenseTimer_Tick(Me, EventArgs.Empty)
+        netConnected = My.Application._floatingLicense IsNot Nothing
+        Return My.Application.LicenseInstalled Or My.Application._evalMode
     End Function
 
     Private Sub Eval_Message_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Eval_Message.Click
@@ -272,8 +285,9 @@ Public Class MainForm
     End Sub
 
     Public Sub License_Check_Result()
-
-
+        lbl_Status.Text = If(Is_Licensed, If(My.Application._evalMode, "Software licensed (evaluation)", "Software licensed"), "Software not licensed")
+        img_Success2.Visible = Is_Licensed
+        img_Fail2.Visible = Not Is_Licensed
     End Sub
 
     ''' <summary>
@@ -308,6 +322,9 @@ Public Class MainForm
     End Function
 
     Public Function ReturnLicense(ByVal lic As System.IntPtr) As Boolean
+        Dim held As Boolean = My.Application._floatingLicense IsNot Nothing
+        My.Application.ReleaseFloatingLicense()
+        Return held AndAlso My.Application._floatingLicense Is Nothing
     End Function
 
     ''' <summary>
@@ -381,7 +398,8 @@ Public Class MainForm
     End Sub
 
     Private Sub LinkLabelChange_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelChange.LinkClicked
-
-
+        My.Application.InstallLicense()
+        Is_Licensed = Is_Licensed Or My.Application.LicenseInstalled
+        License_Check_Result()
     End Sub
 End Class

@@ -17,7 +17,7 @@ Namespace My
         ''' </summary>
         Private _localLicenseProvider As New ZenteZa.ARD.LocalLicenseProvider
         Private _localLicense As Infralution.Licensing.Forms.AuthenticatedLicense
-        Private _floatingLicense As ARDLicenseManagerService.FloatingLicense
+        Friend _floatingLicense As ARDLicenseManagerService.FloatingLicense
         Private _floatingLicenseTimer As Timer
         ''' <summary>
         ''' Set only by MyApplication_Startup: True when the user chose to evaluate, False while a
