@@ -20,13 +20,25 @@ Public Class ActivateForm
     End Sub
 
     Private Sub Button_Activate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Activate.Click
-
+        islicensed = New ZenteZa.ARD.LocalLicenseProvider().ValidateLicenseKey(TextBox1.Text) IsNot Nothing
+        License_Check_Result(LIC_FILE_LOCATION)
     End Sub
 
     Private Sub ActivateForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     End Sub
 
+    ''' <summary>Tells MainForm, the owner, the result and shows it in Activate_Result.</summary>
     Public Sub License_Check_Result(ByVal filepath As String)
-
+        CType(Owner, MainForm).Is_Licensed = islicensed
+        CType(Owner, MainForm).License_Check_Result()
+        Dim Activate_Result As New Activate_Result
+        Activate_Result.Owner = Me
+        Activate_Result.errorcode = If(islicensed, "", "INVALID_KEY")
+        Activate_Result.SerialKey = TextBox1.Text
+        Activate_Result.Software_Name = Software_Name
+        Activate_Result.Software_Version_Code = Software_Version_Code
+        Activate_Result.Label1.Text = If(islicensed, "Activation succeeded.", "Activation failed: the key is not valid (" & Activate_Result.errorcode & ").")
+        Activate_Result.Label2.Text = "License file: " & filepath
+        Activate_Result.ShowDialog()
     End Sub
 End Class

@@ -50,11 +50,29 @@ Public Class EvaluateForm
         If LICENSE_INFORMATION.EvalDataCollected = True Then Me.Close()
     End Sub
 
+    ''' <summary>Starts evaluation mode unless the trial cannot be trusted, and reports it.</summary>
     Private Sub ActivateEval()
-
+        If New Infralution.Licensing.Forms.RegistryEvaluationMonitor(ZenteZa.ARD.LocalLicenseProvider._evalPassword).Invalid Then
+            MessageBox.Show("There appears to be an error starting your trial. Please make sure the computer clock is not set back and try again.")
+            Return
+        End If
+        My.Application._evalMode = True
+        Dim EvaluateResult As New EvaluateResult
+        EvaluateResult.Software_Name = Software_Name
+        EvaluateResult.Software_Version_Code = Software_Version_Code
+        EvaluateResult.Software_Product_Code = Software_Product_Code
+        EvaluateResult.LIC_FILE_LOCATION = LIC_FILE_LOCATION
+        EvaluateResult.ShowDialog()
     End Sub
 
+    ''' <summary>Stores the five fields in the product's registry key, then starts the evaluation.</summary>
     Private Sub SaveEvalData()
-
+        Dim key As String = ProductKey(Software_Name, Software_Version_Code)
+        My.Computer.Registry.SetValue(key, "EvalName", TextBoxName.Text)
+        My.Computer.Registry.SetValue(key, "EvalCompany", TextBoxCompany.Text)
+        My.Computer.Registry.SetValue(key, "EvalEmail", TextBoxEmail.Text)
+        My.Computer.Registry.SetValue(key, "EvalPhone", TextBoxPhone.Text)
+        My.Computer.Registry.SetValue(key, "EvalCountry", TextBoxCountry.Text)
+        ActivateEval()
     End Sub
 End Class
