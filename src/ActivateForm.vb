@@ -40,5 +40,6 @@ Public Class ActivateForm
         Activate_Result.Label1.Text = If(islicensed, "Activation succeeded.", "Activation failed: the key is not valid (" & Activate_Result.errorcode & ").")
         Activate_Result.Label2.Text = "License file: " & filepath
         Activate_Result.ShowDialog()
+        Enabled = True ' as in MainForm: Back hides Activate_Result
     End Sub
 End Class

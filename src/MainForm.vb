@@ -61,9 +61,9 @@ Public Class MainForm
     Public Property LIC_FILE_LOCATION() As String
         Get
             Dim Value As String
-            Value = My.Computer.Registry.GetValue("hkey_local_machine\software\dormelia\" & Software_Name & " " & Software_Version_Code & "\", "installpath", String.Empty)
+            Value = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\DORMELIA\" & Software_Name & " " & Software_Version_Code & "\", "InstallPath", String.Empty)
             If Value = "" Then
-                Value = My.Computer.Registry.GetValue("hkey_local_machine\software\syroto\" & Software_Name & " " & Software_Version_Code & "\", "installpath", String.Empty)
+                Value = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\syroto\" & Software_Name & " " & Software_Version_Code & "\", "InstallPath", String.Empty)
                 isDORMELIA = False
             End If
             Return Value & "\license\sacss.lic"
@@ -88,9 +88,9 @@ Public Class MainForm
             Dim Value As String
 
 
-            Value = My.Computer.Registry.GetValue("hkey_local_machine\software\dormelia\" & Software_Name & " " & Software_Version_Code & "\", "VersionNumber", String.Empty)
+            Value = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\DORMELIA\" & Software_Name & " " & Software_Version_Code & "\", "VersionNumber", String.Empty)
             If Value = "" Then
-                Value = My.Computer.Registry.GetValue("hkey_local_machine\software\syroto\" & Software_Name & " " & Software_Version_Code & "\", "VersionNumber", String.Empty)
+                Value = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\syroto\" & Software_Name & " " & Software_Version_Code & "\", "VersionNumber", String.Empty)
                 isDORMELIA = False
             End If
             Return Value
@@ -147,6 +147,7 @@ Public Class MainForm
             ActivateForm.Software_Product_Code = Software_Product_Code
             Me.Hide()
             ActivateForm.ShowDialog()
+            Enabled = True ' Mono enables again the forms that a dialog disabled when it closes, not when it hides
             Is_Licensed = ActivateForm.islicensed
         End If
     End Sub
