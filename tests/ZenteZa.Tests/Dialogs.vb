@@ -68,11 +68,26 @@ Module Dialogs
             Seen.Add(text)
             Dim act As Action(Of Form) = Steps.Dequeue().Value
             waitingSince = Date.Now
-            top.BeginInvoke(Sub() act(top))
+            top.BeginInvoke(Sub() AsAUser(act, top))
         ElseIf (Date.Now - waitingSince).TotalSeconds > 10 Then
             Seen.Add("UNANSWERED " & text)
             waitingSince = Date.Now
             top.BeginInvoke(Sub() top.Close())
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Runs an answer as a user's click runs: without NUnit's context (a MarshalByRef object) in the
+    ''' call context, which .NET Remoting would send to the licence server, whose type filter refuses it.
+    ''' </summary>
+    Private Sub AsAUser(ByVal act As Action(Of Form), ByVal form As Form)
+        Const Slot As String = "NUnit.Framework.TestExecutionContext"
+        Dim context As Object = Runtime.Remoting.Messaging.CallContext.GetData(Slot)
+        Runtime.Remoting.Messaging.CallContext.FreeNamedDataSlot(Slot)
+        Try
+            act(form)
+        Finally
+            Runtime.Remoting.Messaging.CallContext.SetData(Slot, context)
+        End Try
     End Sub
 End Module

@@ -69,10 +69,7 @@ Public Class JobTests
         Answer("Select License Type", Fill("OK", "RadioButtonFloating", "", "TextBoxAddress", Environment.MachineName, "NumericUpDownPort", "7010"),
                "maximum allowed number (3)", Click("Retry"), "maximum allowed number (3)", Click("Cancel"),
                "Select License Type", Click("Cancel"))
-        Dim context As Object = Runtime.Remoting.Messaging.CallContext.GetData("NUnit.Framework.TestExecutionContext")
-        Runtime.Remoting.Messaging.CallContext.FreeNamedDataSlot("NUnit.Framework.TestExecutionContext")
         form.GetType().GetMethod("LinkLabelChange_LinkClicked", Everything).Invoke(form, {Nothing, Nothing})
-        Runtime.Remoting.Messaging.CallContext.SetData("NUnit.Framework.TestExecutionContext", context)
         Assert.That(Seen.Count, [Is].EqualTo(4), String.Join(vbLf, Seen))
         Assert.That(App.LicenseInstalled, [Is].False)
         Assert.That(IO.File.Exists(ConfigFile), [Is].False)

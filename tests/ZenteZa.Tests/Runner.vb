@@ -1,5 +1,5 @@
 ' Runs this assembly's tests on the main thread, where the program's windows live, and prints
-' each failure and then "N passed, N failed".
+' each test's result and then "N passed, N failed".
 Module Runner
     <STAThread>
     Function Main() As Integer
