@@ -29,7 +29,7 @@ Public Class ActivateForm
 
     ''' <summary>Tells MainForm, the owner, the result and shows it in Activate_Result.</summary>
     Public Sub License_Check_Result(ByVal filepath As String)
-        CType(Owner, MainForm).Is_Licensed = islicensed
+        CType(Owner, MainForm).Is_Licensed = CType(Owner, MainForm).Is_Licensed Or islicensed
         CType(Owner, MainForm).License_Check_Result()
         Dim Activate_Result As New Activate_Result
         Activate_Result.Owner = Me

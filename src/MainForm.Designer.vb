@@ -298,7 +298,7 @@ Partial Class MainForm
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.BackColor = System.Drawing.Color.White
         Me.BackgroundImage = My.Resources.Resources.DORMELIA22
-        Me.ClientSize = New System.Drawing.Size(580, 332)
+        Me.ClientSize = New System.Drawing.Size(580, 375)
         Me.ControlBox = False
         Me.Controls.Add(Me.LinkLabel1)
         Me.Controls.Add(Me.Button2)

@@ -137,7 +137,8 @@ Public Class MainForm
             Me.Hide()
         Else
             ' Standalone path: this form hides before the modal activation dialog opens, and the
-            ' dialog's islicensed result is copied into Is_Licensed once it closes.
+            ' dialog's islicensed result is added to Is_Licensed once it closes; a refused key
+            ' leaves a licence or evaluation already held.
             Dim ActivateForm As New ActivateForm
             ActivateForm.Owner = Me
             ActivateForm.LIC_FILE_LOCATION = LIC_FILE_LOCATION
@@ -148,7 +149,7 @@ Public Class MainForm
             Me.Hide()
             ActivateForm.ShowDialog()
             Enabled = True ' Mono enables again the forms that a dialog disabled when it closes, not when it hides
-            Is_Licensed = ActivateForm.islicensed
+            Is_Licensed = Is_Licensed Or ActivateForm.islicensed
         End If
     End Sub
 

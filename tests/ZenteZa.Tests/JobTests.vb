@@ -108,6 +108,12 @@ Public Class JobTests
         Assert.That(Seen(2), Does.Contain("Your MAC address"))
         Assert.That(form.Is_Licensed, [Is].False)
         Assert.That(form.Visible)
+
+        form = Start("ARD Evaluation", Click("Evaluate"))
+        form.Show()
+        Answer("Enter your activation key", Fill("Activate", "TextBox1", "ABCDE-12345"), "INVALID_KEY", Click("Back"), "Enter your activation key", Click("Back"))
+        form.Button_Activate.PerformClick()
+        Assert.That(form.Is_Licensed And form.lbl_Status.Text = "Software licensed (evaluation)", String.Join(vbLf, Seen))
     End Sub
 
     <Test>
@@ -153,6 +159,7 @@ Public Class JobTests
     <Test>
     Public Sub Advanced_WidensAndNarrowsTheWindow()
         Dim form As MainForm = Shown()
+        Assert.That(form.ClientRectangle.Contains(form.Button2.Location))
         form.Button2.PerformClick()
         Assert.That(form.Width, [Is].EqualTo(960))
         form.Button2.PerformClick()
