@@ -11,7 +11,6 @@ Public Class Set_Server
 
     Private Sub Button_Activate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Activate.Click
         Me.Hide()
-        Dim m As MainForm = New MainForm
         Call LICENSE_INFORMATION.Write_Server_Name(TextBox1.Text, Me.Software_Name, Me.Software_Version_Code)
         Me.Close()
     End Sub
