@@ -49,8 +49,7 @@ Public Class DORMELIAErrorReporting
 
     Private Shared Function GetPathForLogFile(ByVal SOFTWARE_NAME As String, ByVal SOFTWARE_VERSION_CODE As String) As String
 
-        Dim FOI_CUTOFF_file As String = ""
-        Dim LOG_FILE_DIR As String = ""
+        Dim LOG_FILE_PATH As String = ""
 
         If SOFTWARE_NAME <> "Stringer" Then
             ' A missing key or value yields an empty result, so the path becomes "\License\",
@@ -59,14 +58,14 @@ Public Class DORMELIAErrorReporting
 
             ' With InstallPath "C:\App" this gives "C:\App\License\", a folder with a trailing
             ' backslash.
-            FOI_CUTOFF_file = REG_VALUE & "\License\"
+            LOG_FILE_PATH = REG_VALUE & "\License\"
         Else
             Dim REG_VALUE As String = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\DORMELIA\" & SOFTWARE_NAME & " " & SOFTWARE_VERSION_CODE & "\", "InstallPath", String.Empty)
             ' Only for "Stringer" the result names a file, "C:\App\License\Servername.txt".
-            FOI_CUTOFF_file = REG_VALUE & "\License\Servername.txt"
+            LOG_FILE_PATH = REG_VALUE & "\License\Servername.txt"
         End If
-        If FOI_CUTOFF_file <> "" Then
-            Return FOI_CUTOFF_file
+        If LOG_FILE_PATH <> "" Then
+            Return LOG_FILE_PATH
         Else
             Return "C:\"
         End If
