@@ -57,7 +57,7 @@ Public Class Activate_Result
     ''' as hex digits without separators.
     ''' </summary>
     Public Function GetHostIDs() As String
-        Dim diskSerialNumbers = "Your Disk Serial Numbers are: "
+        Dim hostIDs = "Your Disk Serial Numbers are: "
         Dim searcher As Management.ManagementObjectSearcher = _
                     New Management.ManagementObjectSearcher("SELECT * FROM Win32_PhysicalMedia")
 
@@ -65,20 +65,20 @@ Public Class Activate_Result
             If queryObj("SerialNumber") Is Nothing Then
                 Continue For
             End If
-            diskSerialNumbers += "%0A" + queryObj("SerialNumber").ToString + " " + queryObj.Path.RelativePath.ToString + " "
+            hostIDs += "%0A" + queryObj("SerialNumber").ToString + " " + queryObj.Path.RelativePath.ToString + " "
         Next
 
-        diskSerialNumbers += "%0A%0AYour MAC address are: "
+        hostIDs += "%0A%0AYour MAC address are: "
         Dim arrNetworkInterfaces As System.Net.NetworkInformation.NetworkInterface()
         arrNetworkInterfaces = System.Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces()
         For intCounter = 0 To arrNetworkInterfaces.Length - 1
             ' Adapters that are not Up, such as a disconnected one, are left out, so the list
             ' depends on the current network state.
             If arrNetworkInterfaces(intCounter).OperationalStatus = OperationalStatus.Up Then
-                diskSerialNumbers += "%0A" + arrNetworkInterfaces(intCounter).Description + ": " + arrNetworkInterfaces(intCounter).GetPhysicalAddress().ToString
+                hostIDs += "%0A" + arrNetworkInterfaces(intCounter).Description + ": " + arrNetworkInterfaces(intCounter).GetPhysicalAddress().ToString
             End If
         Next
-        Return diskSerialNumbers
+        Return hostIDs
     End Function
 
 

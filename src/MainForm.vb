@@ -239,11 +239,11 @@ Public Class MainForm
 
             If UPDATECHECK = True Then
 
-                Dim newVersion As New org.dyndns.mitano.Service1
-                Dim temp As String = newVersion.CheckVersion(softwareName, softwareVersionCode, "")
-                Dim ServerVersion As Integer = Convert.ToInt32(CURRENTVERSIONNUMBER)
-                Dim NewVersionNo As Integer = Convert.ToInt32(temp)
-                If NewVersionNo > ServerVersion Then
+                Dim versionService As New org.dyndns.mitano.Service1
+                Dim latestVersion As String = versionService.CheckVersion(softwareName, softwareVersionCode, "")
+                Dim InstalledVersion As Integer = Convert.ToInt32(CURRENTVERSIONNUMBER)
+                Dim NewVersionNo As Integer = Convert.ToInt32(latestVersion)
+                If NewVersionNo > InstalledVersion Then
                     Dim ans As Windows.Forms.DialogResult = MessageBox.Show("There is a newer version of " & softwareName & " " & softwareVersionCode & " available from the subscription portal. Would you like to be kept up to date with product releases?", "New Version", MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2)
                     If ans = Windows.Forms.DialogResult.Yes Then
                     ElseIf ans = Windows.Forms.DialogResult.No Then
@@ -335,28 +335,28 @@ Public Class MainForm
     ''' MAC", where the MAC is printed as hex digits without separators.
     ''' </summary>
     Public Function GetHostIDs() As String
-        Dim TheStr As String
+        Dim HostIDs As String
 
-        TheStr = "Your Disk Serial Numbers are: "
+        HostIDs = "Your Disk Serial Numbers are: "
 
-        Dim objWMIService As New System.Management.ManagementObjectSearcher("SELECT * FROM Win32_PhysicalMedia")
-        For Each mo As System.Management.ManagementObject In objWMIService.Get()
+        Dim searcher As New System.Management.ManagementObjectSearcher("SELECT * FROM Win32_PhysicalMedia")
+        For Each mo As System.Management.ManagementObject In searcher.Get()
             If mo("SerialNumber") Is Nothing Then
             Else
-                TheStr = TheStr & vbCrLf & mo("SerialNumber").ToString()
+                HostIDs = HostIDs & vbCrLf & mo("SerialNumber").ToString()
             End If
         Next
 
-        TheStr = TheStr & vbCrLf & "Your MAC address are: "
+        HostIDs = HostIDs & vbCrLf & "Your MAC address are: "
         Dim nics As System.Net.NetworkInformation.NetworkInterface() = System.Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces()
         For i As Integer = 0 To nics.Length - 1
 
             If nics(i).OperationalStatus = Net.NetworkInformation.OperationalStatus.Up Then
 
-                TheStr = TheStr & vbCrLf & nics(i).Description & ": " & nics(i).GetPhysicalAddress().ToString()
+                HostIDs = HostIDs & vbCrLf & nics(i).Description & ": " & nics(i).GetPhysicalAddress().ToString()
             End If
         Next
-        Return TheStr
+        Return HostIDs
     End Function
 
     ''' <summary>
